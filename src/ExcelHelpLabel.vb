@@ -146,6 +146,11 @@ Partial Public Class ExcelHelpLabel
 
             Dim parser As SchemaParser
 
+            ' A map with no schema gets no parser, so its cells clear the labels.
+            If map.Schemas.Count = 0 Then
+                Continue For
+            End If
+
             ' Only the first schema of each map is read. Schemas is 1-based, like XmlMaps.
             Dim textReader As New IO.StringReader(map.Schemas(1).XML)
             ' With no validation handler, a schema read error throws out of this loop and the

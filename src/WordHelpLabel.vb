@@ -91,6 +91,20 @@ Partial Public Class WordHelpLabel
 
 
     ''' <summary>
+    ''' The Location of the schema attached to the document for the node's namespace, or Nothing
+    ''' when none is attached for it.
+    ''' </summary>
+    Private Function GetNodeSchemaLocation(ByVal node As Word.XMLNode) As String
+        For Each xmlSchemaReference As Word.XMLSchemaReference In targetDocument.XMLSchemaReferences
+            If xmlSchemaReference.NamespaceURI = node.NamespaceURI Then
+                Return xmlSchemaReference.Location
+            End If
+        Next
+        Return Nothing
+    End Function
+
+
+    ''' <summary>
     ''' Example: element c inside b inside root a gives "/a/b/c".
     ''' </summary>
     Private Function GetNodePath(ByVal xmlNode As Word.XMLNode) As String
@@ -104,6 +118,9 @@ Partial Public Class WordHelpLabel
     Protected Sub PopulateSchemas()
         Me.documentSchemas = New Dictionary(Of String, SchemaParser)
 
+        If targetDocument Is Nothing Then
+            Return
+        End If
 
         For Each xmlSchemaReference As Word.XMLSchemaReference In targetDocument.XMLSchemaReferences
             If IO.File.Exists(xmlSchemaReference.Location) = False Then
