@@ -6,7 +6,9 @@ Public Class ExcelHelpLabelTests
     <Fact>
     Public Sub SelectingAMappedCellShowsItsElementAndDocumentation()
         Dim workbook As Excel.Workbook = NewWorkbook()
+        workbook.SelectCell(MappedCell(workbook.XmlMaps(1), "/chain"))
         Using label As New ExcelHelpLabel(workbook)
+            Assert.Equal({"chain", "A chain of letters."}, Shown(label))
             workbook.SelectCell(MappedCell(workbook.XmlMaps(1), "/chain/author"))
             Assert.Equal({"author", "Who wrote the chain."}, Shown(label))
         End Using
@@ -43,7 +45,9 @@ Public Class WordHelpLabelTests
     <Fact>
     Public Sub SelectingAnXmlNodeShowsItsNameAndDocumentation()
         Dim document As Word.Document = NewDocument()
+        document.Application.SelectXMLNode(NewNode("/chain"))
         Using label As New WordHelpLabel(document)
+            Assert.Equal({"chain", "A chain of letters."}, Shown(label))
             document.Application.SelectXMLNode(NewNode("/chain/author"))
             Assert.Equal({"author", "Who wrote the chain."}, Shown(label))
         End Using

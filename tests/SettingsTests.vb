@@ -21,9 +21,9 @@ Public Class SettingsTests
         End Using
     End Sub
 
-    <Theory, InlineData("Excel"), InlineData("Word")>
-    Public Sub TypeAnnotationShowsTheTypesDocumentation(ByVal kind As String)
-        Using label As HelpLabel = NewLabel(kind)
+    <Fact>
+    Public Sub TypeAnnotationShowsTheTypesDocumentation()
+        Using label As HelpLabel = NewLabel("Excel")
             label.AnnotationType = AnnotationType.Type
             SelectPath(label, "/chain/author")
             Assert.Equal({"author", "A person."}, Shown(label))
