@@ -9,6 +9,8 @@ Partial Class ExcelHelpLabel
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
         End If
+        ' Unhooks the selection handler from the workbook, which can outlive the label.
+        If disposing Then targetWorkbook = Nothing
         MyBase.Dispose(disposing)
     End Sub
 

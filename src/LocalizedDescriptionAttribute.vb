@@ -76,9 +76,10 @@ Public NotInheritable Class LocalizedDescriptionAttribute
                 resourceTable, Assembly.GetExecutingAssembly())
 
             Try
-                Return resMan.GetString(DescriptionValue)
-            Catch excep As InvalidExpressionException
-                ' Value exists in the attribute, but not in the resource table.
+                ' GetString gives Nothing when the key is not in the resource table.
+                Return If(resMan.GetString(DescriptionValue), Me.DescriptionValue)
+            Catch excep As InvalidOperationException
+                ' The value under the key is not a string.
                 Return Me.DescriptionValue
             Catch excep As MissingManifestResourceException
                 ' No resource table found.

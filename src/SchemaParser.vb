@@ -162,7 +162,7 @@ Public Class SchemaParser
     ''' <param name="name">String representing the name of the element</param>
     ''' <returns>XmlSchemaElement representing the desired element or returns Nothing</returns>
     ''' <remarks></remarks>
-    Private Shared Function GetSchemaElement( _
+    Private Function GetSchemaElement( _
     ByVal schemaObjects As XmlSchemaObjectCollection, ByVal name As String) As XmlSchemaElement
         Dim schemaObject As XmlSchemaObject
         Dim childElement As XmlSchemaElement
@@ -176,6 +176,10 @@ Public Class SchemaParser
                 If childElement.Name = name Then
                     ' The first element with the matching name wins.
                     Return childElement
+                ElseIf childElement.RefName.Name = name Then
+                    ' A reference has no Name; the global element it refers to holds the
+                    ' documentation.
+                    Return CType(targetSchema.Elements(childElement.RefName), XmlSchemaElement)
                 End If
             End If
         Next

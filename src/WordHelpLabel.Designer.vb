@@ -6,6 +6,8 @@ Partial Class WordHelpLabel
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
         End If
+        ' Unhooks the selection handler from the Word application, which can outlive the label.
+        If disposing Then application = Nothing
         MyBase.Dispose(disposing)
     End Sub
 

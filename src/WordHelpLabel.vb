@@ -127,12 +127,13 @@ Partial Public Class WordHelpLabel
                 Continue For
             End If
 
-            Dim xmlTextReader As New Xml.XmlTextReader(xmlSchemaReference.Location)
-            xmlTextReader.XmlResolver = Nothing
-            ' With no validation handler, schema errors are thrown here instead of being reported.
-            Dim xmlSchema As Xml.Schema.XmlSchema = Xml.Schema.XmlSchema.Read(xmlTextReader, Nothing)
-            Dim schemaParser As New SchemaParser(xmlSchema)
-            Me.documentSchemas.Add(xmlSchemaReference.Location, schemaParser)
+            Using xmlTextReader As New Xml.XmlTextReader(xmlSchemaReference.Location)
+                xmlTextReader.XmlResolver = Nothing
+                ' With no validation handler, schema errors are thrown here instead of being reported.
+                Dim xmlSchema As Xml.Schema.XmlSchema = Xml.Schema.XmlSchema.Read(xmlTextReader, Nothing)
+                Dim schemaParser As New SchemaParser(xmlSchema)
+                Me.documentSchemas.Add(xmlSchemaReference.Location, schemaParser)
+            End Using
         Next
     End Sub
 

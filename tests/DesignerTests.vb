@@ -14,4 +14,9 @@ Public Class DesignerTests
         Assert.Equal(description, setting.Description)
     End Sub
 
+    <Fact>
+    Public Sub AKeyMissingFromTheTableIsShownAsItIs()
+        Assert.Equal("NoSuchKey", New LocalizedDescriptionAttribute("NoSuchKey", "ActionsPaneHelpLabel.LabelStrings").Description)
+    End Sub
+
 End Class

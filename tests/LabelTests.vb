@@ -11,6 +11,8 @@ Public Class ExcelHelpLabelTests
             Assert.Equal({"chain", "A chain of letters."}, Shown(label))
             workbook.SelectCell(MappedCell(workbook.XmlMaps(1), "/chain/author"))
             Assert.Equal({"author", "Who wrote the chain."}, Shown(label))
+            workbook.SelectCell(MappedCell(workbook.XmlMaps(1), "/chain/copies"))
+            Assert.Equal({"copies", "How many copies to send."}, Shown(label))
         End Using
     End Sub
 
