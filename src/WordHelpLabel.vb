@@ -108,10 +108,10 @@ Partial Public Class WordHelpLabel
     ''' Example: element c inside b inside root a gives "/a/b/c".
     ''' </summary>
     Private Function GetNodePath(ByVal xmlNode As Word.XMLNode) As String
-        If (xmlNode.ParentNode() Is Nothing) Then
-            Return ("/" + xmlNode.BaseName)
+        If xmlNode.ParentNode Is Nothing Then
+            Return PathSeparator + xmlNode.BaseName
         End If
-        Return (GetNodePath(xmlNode.ParentNode) + ("/" + xmlNode.BaseName))
+        Return GetNodePath(xmlNode.ParentNode) + PathSeparator + xmlNode.BaseName
     End Function
 
 
