@@ -74,10 +74,10 @@ Public Class SchemaParser
     ''' <returns>XmlSchemaElement at the end of path or Nothing.</returns>
     ''' <remarks></remarks>
     Protected Function GetPathElement(ByVal path As String) As XmlSchemaElement
-        ' Comparing an Integer with Nothing compares it with 0, so this branch is taken when the
-        ' only separator is the leading one. For "/chain", LastIndexOf is 0 and TrimStart leaves
-        ' "chain". For "/chain/author", it is 6, giving child "author" and parent "/chain".
-        If path.LastIndexOf(pathSeparator) = Nothing Then
+        ' This branch is taken when the only separator is the leading one. For "/chain",
+        ' LastIndexOf is 0 and TrimStart leaves "chain". For "/chain/author", it is 6, giving child
+        ' "author" and parent "/chain".
+        If path.LastIndexOf(pathSeparator) = 0 Then
             ' The path refers to a top-level element of the schema.
             Return GetSchemaElement(Me.targetSchema.Items, path.TrimStart(pathSeparator))
         Else
